@@ -1,4 +1,4 @@
-<%@ Page Language="vb" AutoEventWireup="false" Inherits="admin_reporting_scheduledreports" CodeFile="scheduledreports.aspx.vb" EnableEventValidation="true" ViewStateEncryptionMode="Always" %>
+<%@ Page Language="vb" AutoEventWireup="false" Inherits="admin_reporting_scheduledreports" CodeBehind="scheduledreports.aspx.vb" EnableEventValidation="true" ViewStateEncryptionMode="Always" %>
 
 <!DOCTYPE html>
 

@@ -1,0 +1,27 @@
+Namespace Passwordstate
+
+    Public Class Common
+
+        ''' <summary>
+        ''' Keeps the user that the web server signed in as Session("UserID"); a new session also takes the
+        ''' PassiveNode setting. A request with no signed-in user ends with 401.
+        ''' </summary>
+        Public Shared Sub QuerySessionStatus(ByVal path As String)
+            Dim context As HttpContext = HttpContext.Current
+            Dim userID As String = context.Request.ServerVariables("REMOTE_USER")
+            If String.IsNullOrEmpty(userID) Then
+                context.Response.StatusCode = 401
+                context.Response.End()
+            End If
+            If context.Session.IsNewSession Then
+                context.Session("PassiveNode") = (ConfigurationManager.AppSettings("PassiveNode") = "True")
+            End If
+            context.Session("UserID") = userID
+        End Sub
+
+        ''' <summary>The style block for the page's head: the BaseColor class in the configured colour.</summary>
+        Public Shared Function ReturnCSSStyling() As String
+            Return "<style type=""text/css"">.BaseColor { background-color: " & ConfigurationManager.AppSettings("BaseColor") & "; }</style>"
+        End Function
+    End Class
+End Namespace

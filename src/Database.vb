@@ -1,0 +1,29 @@
+Namespace Passwordstate
+
+    ''' <summary>
+    ''' Runs SQL against the SQLite database that the connection string "Reports" names. The first use of an
+    ''' empty database creates its tables from App_Data/schema.sql.
+    ''' </summary>
+    Public Class Database
+
+        ''' <summary>Runs the SQL with values bound as @p0, @p1, ... and returns what it selects.</summary>
+        Public Shared Function Query(ByVal sql As String, ByVal ParamArray values() As Object) As DataTable
+            Using connection As New SqliteConnection(ConfigurationManager.ConnectionStrings("Reports").ConnectionString)
+                connection.Open()
+                Using command As New SqliteCommand("SELECT count(*) FROM sqlite_master", connection)
+                    If command.ExecuteScalar() = 0 Then
+                        command.CommandText = IO.File.ReadAllText(Hosting.HostingEnvironment.MapPath("~/App_Data/schema.sql"))
+                        command.ExecuteNonQuery()
+                    End If
+                    command.CommandText = sql
+                    For i As Integer = 0 To values.Length - 1
+                        command.Parameters.AddWithValue("@p" & i, values(i))
+                    Next
+                    Dim table As New DataTable()
+                    table.Load(command.ExecuteReader())
+                    Return table
+                End Using
+            End Using
+        End Function
+    End Class
+End Namespace
