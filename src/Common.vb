@@ -2,10 +2,7 @@ Namespace Passwordstate
 
     Public Class Common
 
-        ''' <summary>
-        ''' Keeps the user that the web server signed in as Session("UserID"); a new session also takes the
-        ''' PassiveNode setting. A request with no signed-in user ends with 401.
-        ''' </summary>
+        ''' <summary>Keeps the user that the web server signed in as Session("UserID"), else ends with 401.</summary>
         Public Shared Sub QuerySessionStatus(ByVal path As String)
             Dim context As HttpContext = HttpContext.Current
             Dim userID As String = context.Request.ServerVariables("REMOTE_USER")
@@ -19,7 +16,6 @@ Namespace Passwordstate
             context.Session("UserID") = userID
         End Sub
 
-        ''' <summary>The style block for the page's head: the BaseColor class in the configured colour.</summary>
         Public Shared Function ReturnCSSStyling() As String
             Return "<style type=""text/css"">.BaseColor { background-color: " & ConfigurationManager.AppSettings("BaseColor") & "; }</style>"
         End Function

@@ -1,12 +1,9 @@
 Namespace Passwordstate
 
-    ''' <summary>
-    ''' Runs SQL against the SQLite database that the connection string "Reports" names. The first use of an
-    ''' empty database creates its tables from App_Data/schema.sql.
-    ''' </summary>
+    ''' <summary>The SQLite database of the connection string "Reports"; its first use creates the tables.</summary>
     Public Class Database
 
-        ''' <summary>Runs the SQL with values bound as @p0, @p1, ... and returns what it selects.</summary>
+        ''' <summary>Binds the values as @p0, @p1, ...</summary>
         Public Shared Function Query(ByVal sql As String, ByVal ParamArray values() As Object) As DataTable
             Using connection As New SqliteConnection(ConfigurationManager.ConnectionStrings("Reports").ConnectionString)
                 connection.Open()

@@ -1,5 +1,4 @@
-' Stand-in for Telerik's menu, combo box, script and AJAX controls: plain HTML that posts back, with
-' the client calls that the page's script makes.
+' Stand-in for Telerik's menu, combo box, script and AJAX controls, with their client calls.
 
 Namespace Global.Telerik.Web
     Public Class SkinRegistrar
@@ -10,12 +9,12 @@ Namespace Global.Telerik.Web
 End Namespace
 
 Public Class ControlItem
+    Inherits LooksSettings
     Private itemValue As String
     Public Property Text As String
     Public Property ImageUrl As String
 
-    ''' <summary>Falls back to Text when not set.</summary>
-    Public Property Value As String
+        Public Property Value As String
         Get
             Return If(itemValue, Text)
         End Get
@@ -29,9 +28,6 @@ End Class
 Public Class RadMenuItem
     Inherits ControlItem
     Public Property Style As String
-    Public Property HoveredImageUrl As String
-    Public Property ExpandedImageUrl As String
-    Public Property FocusedCssClass As String
     Public Property PostBack As Boolean = True
     Public ReadOnly Property GroupSettings As New MenuItemGroupSettings
     Public ReadOnly Property Items As New List(Of RadMenuItem)
@@ -58,10 +54,10 @@ Public Class RadMenuEventArgs
     End Sub
 End Class
 
-''' <summary>Nested lists of items; a click calls OnClientItemClicking, then posts "path|value" back.</summary>
-<ParseChildren(True), PersistChildren(False)>
+' Nested lists of items: a click calls OnClientItemClicking, then posts "path|value" back.
+<ParseChildren(True)>
 Public Class RadMenu
-    Inherits WebControl
+    Inherits Panel
     Implements IPostBackEventHandler
 
     Public Event ItemClick As RadMenuEventHandler
@@ -72,24 +68,12 @@ Public Class RadMenu
     Public ReadOnly Property CollapseAnimation As New AnimationSettings
     Public ReadOnly Property Items As New List(Of RadMenuItem)
 
-    Protected Overrides ReadOnly Property TagKey As HtmlTextWriterTag
-        Get
-            Return HtmlTextWriterTag.Div
-        End Get
-    End Property
-
-    Protected Overrides Sub OnPreRender(e As EventArgs)
-        MyBase.OnPreRender(e)
-        ClientFunctions.Register(Me)
-    End Sub
-
     Protected Overrides Sub RenderContents(writer As HtmlTextWriter)
         RenderItems(writer, Items, "")
     End Sub
 
     Private Sub RenderItems(writer As HtmlTextWriter, items As List(Of RadMenuItem), path As String)
-        writer.Write(If(path = "", "<ul style=""list-style:none;margin:0;padding:0"">",
-                     "<ul style=""display:none;position:absolute;list-style:none;margin:0;padding:4px;background:#fff;border:1px solid #ccc"">"))
+        writer.Write(If(path = "", "<ul style=""list-style:none"">", "<ul hidden style=""position:absolute;list-style:none;background:#fff"">"))
         For i = 0 To items.Count - 1
             Dim item = items(i)
             writer.Write("<li style=""{0}""><a href=""#"" data-value=""{1}"" onclick=""return radMenuClick(this, '{2}', '{3}', {4}, {5})"">",
@@ -124,8 +108,8 @@ Public Class RadComboBoxSelectedIndexChangedEventArgs
     Inherits EventArgs
 End Class
 
-''' <summary>A select box; a change calls OnClientSelectedIndexChanging, then posts back when AutoPostBack.</summary>
-<ParseChildren(True), PersistChildren(False)>
+' A select box: a change calls OnClientSelectedIndexChanging, then posts back when AutoPostBack.
+<ParseChildren(True)>
 Public Class RadComboBox
     Inherits WebControl
     Implements IPostBackDataHandler
@@ -137,8 +121,7 @@ Public Class RadComboBox
     Public Property ZIndex As Integer
     Public ReadOnly Property Items As New List(Of RadComboBoxItem)
 
-    ''' <summary>Setting it selects the item whose Value matches.</summary>
-    Public Property SelectedValue As String
+        Public Property SelectedValue As String
         Get
             Return If(ViewState("SelectedValue"), Items(0).Value)
         End Get
@@ -152,11 +135,6 @@ Public Class RadComboBox
             Return HtmlTextWriterTag.Select
         End Get
     End Property
-
-    Protected Overrides Sub OnPreRender(e As EventArgs)
-        MyBase.OnPreRender(e)
-        ClientFunctions.Register(Me)
-    End Sub
 
     Protected Overrides Sub AddAttributesToRender(writer As HtmlTextWriter)
         MyBase.AddAttributesToRender(writer)
@@ -183,12 +161,50 @@ Public Class RadComboBox
     End Sub
 End Class
 
+' Also renders the functions that the other controls call in the browser.
 Public Class RadScriptManager
     Inherits ScriptManager
+
+    Protected Overrides Sub OnPreRender(e As EventArgs)
+        MyBase.OnPreRender(e)
+        Page.ClientScript.GetPostBackEventReference(Me, "")
+        Page.ClientScript.RegisterClientScriptBlock(GetType(RadScriptManager), "Telerik", Script, True)
+    End Sub
+
+    Private Const Script As String = "
+function radArgs(item) {
+  var args = { get_item: function () { return item; }, set_cancel: function (c) { args.cancel = c; } };
+  return args;
+}
+function radMenuClick(link, id, path, handler, postBack) {
+  var args = radArgs({ get_text: function () { return link.textContent.trim(); },
+    get_value: function () { return link.dataset.value; }, set_value: function (v) { link.dataset.value = v; } });
+  var group = link.nextElementSibling;
+  if (handler) handler({ get_element: function () { return link.closest('div'); } }, args);
+  if (group) group.hidden = !group.hidden;
+  if (!args.cancel && postBack) __doPostBack(id, path + '|' + link.dataset.value);
+  return false;
+}
+function radComboChange(select, handler, postBack) {
+  var option = select.options[select.selectedIndex];
+  var args = radArgs({ get_text: function () { return option.text; }, get_value: function () { return option.value; },
+    get_index: function () { return select.selectedIndex; } });
+  if (handler) handler(select, args);
+  if (args.cancel) select.selectedIndex = select.dataset.index;
+  else if (postBack) __doPostBack(select.name, '');
+  else select.dataset.index = select.selectedIndex;
+}
+function radGridRows(keys, rows) {
+  var owner = { get_clientDataKeyNames: function () { return keys; } };
+  Object.keys(rows).forEach(function (id) {
+    Sys.Application.addComponent({ get_id: function () { return id; }, get_owner: function () { return owner; },
+      getDataKeyValue: function (name) { return rows[id][name]; } });
+  });
+}"
 End Class
 
-''' <summary>Full postbacks stand in for the partial ones that these settings ask for.</summary>
-<ParseChildren(True), PersistChildren(False)>
+' Full postbacks stand in for the partial ones that these settings ask for.
+<ParseChildren(True)>
 Public Class RadAjaxManager
     Inherits Control
     Public Property AsyncPostBackTimeout As Integer
@@ -212,44 +228,3 @@ End Class
 Public Class RadCodeBlock
     Inherits Control
 End Class
-
-''' <summary>The browser's side of the controls above.</summary>
-Friend Module ClientFunctions
-    Private Const Script As String = "
-function radArgs(item) {
-  var args = { cancel: false, get_item: function () { return item; }, set_cancel: function (c) { args.cancel = c; } };
-  return args;
-}
-function radMenuClick(link, id, path, handler, postBack) {
-  var item = { get_text: function () { return link.textContent.trim(); },
-get_value: function () { return link.getAttribute('data-value'); },
-set_value: function (v) { link.setAttribute('data-value', v); } };
-  var args = radArgs(item), group = link.nextElementSibling;
-  if (handler) handler({ get_element: function () { return link.closest('div'); } }, args);
-  if (group) group.style.display = group.style.display == 'none' ? '' : 'none';
-  if (!args.cancel && postBack) __doPostBack(id, path + '|' + item.get_value());
-  return false;
-}
-function radComboChange(select, handler, postBack) {
-  var option = select.options[select.selectedIndex];
-  var args = radArgs({ get_text: function () { return option.text; }, get_value: function () { return option.value; },
-get_index: function () { return select.selectedIndex; } });
-  if (handler) handler(select, args);
-  if (args.cancel) select.selectedIndex = select.getAttribute('data-index');
-  else if (postBack) __doPostBack(select.name, '');
-  else select.setAttribute('data-index', select.selectedIndex);
-}
-function radGridRows(keys, rows) {
-  var owner = { get_clientDataKeyNames: function () { return keys; } };
-  Object.keys(rows).forEach(function (id) {
-Sys.Application.addComponent({ get_id: function () { return id; }, get_owner: function () { return owner; },
-  getDataKeyValue: function (name) { return rows[id][name]; } });
-  });
-}"
-
-    Public Sub Register(control As Control)
-        control.Page.ClientScript.GetPostBackEventReference(control, "")
-        control.Page.ClientScript.RegisterClientScriptBlock(GetType(RadGrid), "Telerik", Script, True)
-    End Sub
-End Module
-

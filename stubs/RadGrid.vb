@@ -1,9 +1,8 @@
-' Stand-in for Telerik's RadGrid: a table of template columns over the DataTable that NeedDataSource
-' gives, with paging, sorting and column filters.
+' Stand-in for Telerik's RadGrid: template columns over NeedDataSource's DataTable, paged, sorted and filtered.
 
-<ParseChildren(True), PersistChildren(False)>
+<ParseChildren(True)>
 Public Class RadGrid
-    Inherits WebControl
+    Inherits Table
     Implements INamingContainer, IPostBackEventHandler
 
     Public Event NeedDataSource As EventHandler(Of GridNeedDataSourceEventArgs)
@@ -21,48 +20,28 @@ Public Class RadGrid
     Public ReadOnly Property GroupingSettings As New GridGroupingSettings
     Public ReadOnly Property ClientSettings As New GridClientSettings
     Public ReadOnly Property FilterMenu As New GridFilterMenu
+    Public Property AllowPaging As Boolean
+    Public Property PageSize As Integer = 10
+    Public Property CurrentPageIndex As Integer
     Private pageCount As Integer
 
-    Public Property AllowPaging As Boolean
-        Get
-            Return If(ViewState("AllowPaging"), False)
-        End Get
-        Set(value As Boolean)
-            ViewState("AllowPaging") = value
-        End Set
-    End Property
+    Protected Overrides Function SaveViewState() As Object
+        Return New Object() {MyBase.SaveViewState(), AllowPaging, PageSize, CurrentPageIndex}
+    End Function
 
-    Public Property PageSize As Integer
-        Get
-            Return If(ViewState("PageSize"), 10)
-        End Get
-        Set(value As Integer)
-            ViewState("PageSize") = value
-        End Set
-    End Property
-
-    Public Property CurrentPageIndex As Integer
-        Get
-            Return If(ViewState("CurrentPageIndex"), 0)
-        End Get
-        Set(value As Integer)
-            ViewState("CurrentPageIndex") = value
-        End Set
-    End Property
-
-    Protected Overrides ReadOnly Property TagKey As HtmlTextWriterTag
-        Get
-            Return HtmlTextWriterTag.Table
-        End Get
-    End Property
+    Protected Overrides Sub LoadViewState(state As Object)
+        MyBase.LoadViewState(state(0))
+        AllowPaging = state(1)
+        PageSize = state(2)
+        CurrentPageIndex = state(3)
+    End Sub
 
     Public Sub Rebind()
         ChildControlsCreated = False
     End Sub
 
-    ''' <summary>Asks for the data, then makes a row for each item of the current page.</summary>
+    ' Asks for the data, then makes a row for each item of the current page.
     Protected Overrides Sub CreateChildControls()
-        Controls.Clear()
         RaiseEvent NeedDataSource(Me, New GridNeedDataSourceEventArgs())
         Dim view As New DataView(DataSource, "", If(ViewState("Sort"), ""), DataViewRowState.CurrentRows)
         Dim items = view.Cast(Of DataRowView)().Where(AddressOf PassesFilters).ToList()
@@ -111,7 +90,7 @@ Public Class RadGrid
         Return True
     End Function
 
-    ''' <summary>Header links send "Sort$column", pager links "Page$index", filter boxes "Filter".</summary>
+    ' Header links send "Sort$column", pager links "Page$index", filter boxes "Filter".
     Public Sub RaisePostBackEvent(argument As String) Implements IPostBackEventHandler.RaisePostBackEvent
         Dim parts = argument.Split("$"c)
         Select Case parts(0)
@@ -135,11 +114,10 @@ Public Class RadGrid
         Return True
     End Function
 
-    ''' <summary>Hands each row's client data key values to the browser, where $find(row.id) reads them.</summary>
+    ' Hands each row's client data key values to the browser, where $find(row.id) reads them.
     Protected Overrides Sub OnPreRender(e As EventArgs)
         EnsureChildControls()
         MyBase.OnPreRender(e)
-        ClientFunctions.Register(Me)
         Dim keys = MasterTableView.ClientDataKeyNames.Split(","c)
         Dim rows = Controls.OfType(Of GridDataItem)().ToDictionary(Function(r) r.ClientID,
             Function(r) keys.ToDictionary(Function(k) k, Function(k) DataBinder.Eval(r.DataItem, k).ToString()))
@@ -150,24 +128,19 @@ Public Class RadGrid
 
     Protected Overrides Sub RenderContents(writer As HtmlTextWriter)
         Dim columns = MasterTableView.Columns
-        Dim link = Function(argument As String) Page.ClientScript.GetPostBackEventReference(Me, argument)
+        Dim shown = Enumerable.Range(0, columns.Count).Where(Function(i) columns(i).Visible).ToList()
+        Dim link = Function(argument As String) "javascript:" & Page.ClientScript.GetPostBackEventReference(Me, argument)
         writer.Write("<tr>")
-        For i = 0 To columns.Count - 1
-            If Not columns(i).Visible Then Continue For
+        For Each i In shown
             columns(i).HeaderStyle.AddAttributesToRender(writer)
             writer.RenderBeginTag(HtmlTextWriterTag.Th)
-            If AllowSorting AndAlso columns(i).SortExpression <> "" Then
-                writer.Write("<a href=""javascript:{0}"">{1}</a>", link("Sort$" & i), columns(i).HeaderText)
-            Else
-                writer.Write(columns(i).HeaderText)
-            End If
+            writer.Write(If(AllowSorting AndAlso columns(i).SortExpression <> "", "<a href=""{0}"">{1}</a>", "{1}"), link("Sort$" & i), columns(i).HeaderText)
             writer.RenderEndTag()
         Next
         writer.Write("</tr>")
         If AllowFilteringByColumn Then
             writer.Write("<tr>")
-            For i = 0 To columns.Count - 1
-                If Not columns(i).Visible Then Continue For
+            For Each i In shown
                 writer.Write("<td>")
                 If columns(i).AllowFiltering Then
                     writer.Write("<input name=""{0}$Filter{1}"" value=""{2}"" style=""width:{3}"" onchange=""{4}"" /><select name=""{0}$Function{1}"" onchange=""{4}"">",
@@ -183,16 +156,16 @@ Public Class RadGrid
         End If
         RenderChildren(writer)
         If AllowPaging Then
-            writer.Write("<tr><td colspan=""{0}"">", columns.Where(Function(c) c.Visible).Count())
+            writer.Write("<tr><td colspan=""{0}"">", shown.Count)
             For p = 0 To pageCount - 1
-                writer.Write(If(p = CurrentPageIndex, "<b>{1}</b> ", "<a href=""javascript:{0}"">{1}</a> "), link("Page$" & p), p + 1)
+                writer.Write(If(p = CurrentPageIndex, "<b>{1}</b> ", "<a href=""{0}"">{1}</a> "), link("Page$" & p), p + 1)
             Next
             writer.Write("</td></tr>")
         End If
     End Sub
 End Class
 
-''' <summary>A grid row, and the container of its templates: Container.DataItem is its data item.</summary>
+' A grid row, and the container of its templates: Container.DataItem is its data item.
 Public Class GridDataItem
     Inherits TableRow
     Implements IDataItemContainer
@@ -228,7 +201,7 @@ Public Class GridTemplateColumn
     Public Property ItemTemplate As ITemplate
 End Class
 
-''' <summary>The filter functions that the grid's filter boxes offer, one item for each.</summary>
+' The filter functions that the grid's filter boxes offer, one item for each.
 Public Class GridFilterMenu
     Inherits RadMenu
 
@@ -244,7 +217,7 @@ Public Class GridGroupingSettings
     Public Property CaseSensitive As Boolean = True
 End Class
 
-''' <summary>Settings that only set looks or client behaviour: every attribute parses and does nothing.</summary>
+' Settings that only set looks or client behaviour: every attribute parses and does nothing.
 Public Class LooksSettings
     Implements IAttributeAccessor
 
