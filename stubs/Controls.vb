@@ -73,7 +73,7 @@ Public Class RadMenu
     End Sub
 
     Private Sub RenderItems(writer As HtmlTextWriter, items As List(Of RadMenuItem), path As String)
-        writer.Write(If(path = "", "<ul style=""list-style:none"">", "<ul hidden style=""position:absolute;list-style:none;background:#fff"">"))
+        writer.Write(If(path = "", "<ul style=""list-style:none"">", "<ul hidden style=""position:absolute;z-index:1;list-style:none;background:#fff"">"))
         For i = 0 To items.Count - 1
             Dim item = items(i)
             writer.Write("<li style=""{0}""><a href=""#"" data-value=""{1}"" onclick=""return radMenuClick(this, '{2}', '{3}', {4}, {5})"">",
