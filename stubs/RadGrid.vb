@@ -129,12 +129,12 @@ Public Class RadGrid
     Protected Overrides Sub RenderContents(writer As HtmlTextWriter)
         Dim columns = MasterTableView.Columns
         Dim shown = Enumerable.Range(0, columns.Count).Where(Function(i) columns(i).Visible).ToList()
-        Dim link = Function(argument As String) "javascript:" & Page.ClientScript.GetPostBackEventReference(Me, argument)
+        Dim link = Function(argument As String) Page.ClientScript.GetPostBackEventReference(Me, argument)
         writer.Write("<tr>")
         For Each i In shown
             columns(i).HeaderStyle.AddAttributesToRender(writer)
             writer.RenderBeginTag(HtmlTextWriterTag.Th)
-            writer.Write(If(AllowSorting AndAlso columns(i).SortExpression <> "", "<a href=""{0}"">{1}</a>", "{1}"), link("Sort$" & i), columns(i).HeaderText)
+            writer.Write(If(AllowSorting AndAlso columns(i).SortExpression <> "", "<a href=""javascript:{0}"">{1}</a>", "{1}"), link("Sort$" & i), columns(i).HeaderText)
             writer.RenderEndTag()
         Next
         writer.Write("</tr>")
@@ -158,7 +158,7 @@ Public Class RadGrid
         If AllowPaging Then
             writer.Write("<tr><td colspan=""{0}"">", shown.Count)
             For p = 0 To pageCount - 1
-                writer.Write(If(p = CurrentPageIndex, "<b>{1}</b> ", "<a href=""{0}"">{1}</a> "), link("Page$" & p), p + 1)
+                writer.Write(If(p = CurrentPageIndex, "<b>{1}</b> ", "<a href=""javascript:{0}"">{1}</a> "), link("Page$" & p), p + 1)
             Next
             writer.Write("</td></tr>")
         End If
