@@ -14,7 +14,7 @@ Public Class ControlItem
     Public Property Text As String
     Public Property ImageUrl As String
 
-        Public Property Value As String
+    Public Property Value As String
         Get
             Return If(itemValue, Text)
         End Get
@@ -121,7 +121,7 @@ Public Class RadComboBox
     Public Property ZIndex As Integer
     Public ReadOnly Property Items As New List(Of RadComboBoxItem)
 
-        Public Property SelectedValue As String
+    Public Property SelectedValue As String
         Get
             Return If(ViewState("SelectedValue"), Items(0).Value)
         End Get
