@@ -86,22 +86,22 @@ Partial Public Class admin_reporting_scheduledreports
     End Sub
 
     Protected Sub GridActionsComboBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As RadComboBoxSelectedIndexChangedEventArgs) Handles GridActionsComboBox.SelectedIndexChanged
-        Dim themeToSave As String = GridActionsComboBox.SelectedValue
+        Dim pageSizeToSave As String = GridActionsComboBox.SelectedValue
 
-        If themeToSave = "0" Then
+        If pageSizeToSave = "0" Then
             RadGrid1.AllowPaging = False
         Else
-            If themeToSave <> "Save" Then
+            If pageSizeToSave <> "Save" Then
                 RadGrid1.AllowPaging = True
-                RadGrid1.PageSize = themeToSave
+                RadGrid1.PageSize = pageSizeToSave
             Else
                 ' "Save" keeps the current page size and saves it. "0" turns paging off, and any
                 ' other value is used as the new page size.
-                themeToSave = RadGrid1.PageSize
+                pageSizeToSave = RadGrid1.PageSize
             End If
         End If
 
-        GridSetting.SaveGridSettings("AdminReports", Session("ScreenResolution"), RadGrid1, themeToSave)
+        GridSetting.SaveGridSettings("AdminReports", Session("ScreenResolution"), RadGrid1, pageSizeToSave)
         ' Returns to the first page, because a larger page size can leave the current page index
         ' past the last page.
         RadGrid1.CurrentPageIndex = 0
